@@ -399,7 +399,7 @@ Public Class frmSubMain
         Dim strPreview As String
 
         strDetailPath = mdlBlackGlass.LoadTextFile(mdlBlackGlass.GetPath & "\XML\TEMPLATES\" & mdlBlackGlass.strPreset & "\details.txt")
-        strPreview = mdlBlackGlass.GetPath & "\XML\TEMPLATES\" & mdlBlackGlass.strPreset & "\preview.png"
+        strPreview = (mdlBlackGlass.GetPath & "\XML\TEMPLATES\" & mdlBlackGlass.strPreset & "\preview.png").Replace("\", IO.Path.DirectorySeparatorChar)
 
         If btnDetail.Text = "Details" Then
             lbldetails.Text = strDetailPath

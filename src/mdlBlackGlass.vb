@@ -48,7 +48,7 @@ Module mdlBlackGlass
     Public Function GetPath() As String
 
         Dim strPath As String = System.Reflection.Assembly.GetExecutingAssembly.Location
-        Dim x As Integer = InStrRev(strPath, "\")
+        Dim x As Integer = InStrRev(strPath, IO.Path.DirectorySeparatorChar)
         strPath = strPath.Substring(0, x)
         Return strPath
 
@@ -1024,7 +1024,7 @@ Module mdlBlackGlass
         strRSS += strRSSMenu & strWeather & strDiffuseMenu & strPresetMenu & strTopBarMenu
         strItems += strRSS
 
-        WriteFile("menuitems.ini", strItems)
+        WriteFile(GetPath() & "menuitems.ini", strItems)
 
     End Sub
 
@@ -1073,7 +1073,7 @@ Module mdlBlackGlass
                 ' existing ones.
                 For Each strSrcFile As String In System.IO.Directory.GetFiles(strSrcSubDir)
 
-                    Dim strBuffer() As String = strSrcFile.Split("\")
+                    Dim strBuffer() As String = strSrcFile.Split(IO.Path.DirectorySeparatorChar)
                     Dim iBuffer As Integer = strBuffer.Length - 1
                     System.IO.File.Copy(strSrcFile, strDestFile & strBuffer(iBuffer), True)
                 Next
@@ -1084,7 +1084,7 @@ Module mdlBlackGlass
         'COPY TOP FILES
         For Each strSrcFile As String In System.IO.Directory.GetFiles(strSrcDir)
 
-            Dim strBuffer() As String = strSrcFile.Split("\")
+            Dim strBuffer() As String = strSrcFile.Split(IO.Path.DirectorySeparatorChar)
             Dim iBuffer As Integer = strBuffer.Length - 1
             ' At the top level only generated .xml files are copied; the template.xml sources stay
             ' behind.

@@ -44,4 +44,14 @@ Namespace My
             End Get
         End Property
     End Class
+
+    Friend Module MySettingsProperty
+
+        Friend ReadOnly Property Settings() As Global.BlackGlassMod.My.MySettings
+            Get
+                Return Global.BlackGlassMod.My.MySettings.Default
+            End Get
+        End Property
+
+    End Module
 End Namespace
