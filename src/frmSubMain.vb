@@ -17,7 +17,6 @@ Public Class frmSubMain
             strBottom = lstLabel.Items(intCurrent - 1)
             lstLabel.Items(intCurrent - 1) = strTop
             lstLabel.Items(intCurrent) = strBottom
-            lstLabel.SelectedIndex = intCurrent - 1
 
             strTop = lstPlugin.Items(intCurrent)
             strBottom = lstPlugin.Items(intCurrent - 1)
@@ -28,6 +27,7 @@ Public Class frmSubMain
             strBottom = lstBackdrop.Items(intCurrent - 1)
             lstBackdrop.Items(intCurrent - 1) = strTop
             lstBackdrop.Items(intCurrent) = strBottom
+            lstLabel.SelectedIndex = intCurrent - 1
 
         End If
     End Sub

@@ -47,6 +47,8 @@ Public Class JobTests
             Assert.Equal({"501", "1"}, frm.lstPlugin.Items.Cast(Of String).Take(2))
             Assert.Equal({"music", "videos"}, frm.lstBackdrop.Items.Cast(Of String).Take(2))
             Assert.Equal(0, frm.lstLabel.SelectedIndex)
+            Assert.Equal("501", frm.txtPlugin.Text)
+            Assert.Equal("music", frm.txtBackDrop.Text)
 
             frm.btnUp.PerformClick()
             Assert.Equal("Music", frm.lstLabel.Items(0))
