@@ -280,10 +280,10 @@ Public Class frmSubMain
     Private Sub txtPlugin_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPlugin.KeyPress
 
         Dim str As String
-        str = "0123456789"
+        str = "0123456789" & vbBack
 
-        ' Only the ten digit characters pass; every other key press, control keys included, is
-        ' discarded.
+        ' Only the ten digit characters and backspace pass; every other key press, other control
+        ' keys included, is discarded.
         If str.IndexOf(e.KeyChar) = -1 Then
 
             e.Handled = True
@@ -341,9 +341,8 @@ Public Class frmSubMain
                                MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly) = Windows.Forms.DialogResult.Yes
         If bolRUNME Then
             fbdSkinDir.SelectedPath = "c:\ProgramData\Team MediaPortal\MediaPortal\skin"
-            fbdSkinDir.ShowDialog()
-            ' The dialog result is not read, so a cancelled dialog keeps the starting path; only
-            ' the fonts.xml test decides whether files are copied.
+            ' A cancelled dialog copies nothing.
+            If fbdSkinDir.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
             strSkinDir = fbdSkinDir.SelectedPath & "\"
             ' fonts.xml marks a skin folder; without it nothing is overwritten.
             If System.IO.File.Exists(strSkinDir & "fonts.xml") Then
@@ -403,8 +402,11 @@ Public Class frmSubMain
 
         If btnDetail.Text = "Details" Then
             lbldetails.Text = strDetailPath
-            ' Image.FromFile throws if the preset has no preview.png.
+            ' Image.FromFile throws if the preset has no preview.png. The image shown before is
+            ' disposed, which frees its file.
+            Dim imgOld As Image = pboxPreview.Image
             pboxPreview.Image = Image.FromFile(strPreview)
+            If imgOld IsNot Nothing Then imgOld.Dispose()
             Me.Width = 991
             btnDetail.Text = "Hide"
         Else

@@ -93,7 +93,7 @@ Module mdlBlackGlass
 
         '--- START OF PLUGIN SETTINGS ---
 
-        Dim objIO As New System.IO.StreamReader(GetPath() & "settings.ini")
+        Using objIO As New System.IO.StreamReader(GetPath() & "settings.ini")
 
         Dim bolFirstDif As Boolean = True
         Dim bolFirstPlug As Boolean = True
@@ -223,7 +223,7 @@ Module mdlBlackGlass
 
         Loop
 
-        objIO.Close()
+        End Using
 
     End Sub
 
@@ -231,7 +231,7 @@ Module mdlBlackGlass
 
         '--- START OF MENU SETTINGS ---
 
-        Dim objIO As New System.IO.StreamReader(GetPath() & "menuitems.ini")
+        Using objIO As New System.IO.StreamReader(GetPath() & "menuitems.ini")
 
         Dim bolFirst As Boolean = True
 
@@ -320,7 +320,7 @@ Module mdlBlackGlass
 
         Loop
 
-        objIO.Close()
+        End Using
 
     End Sub
 
@@ -464,17 +464,18 @@ Module mdlBlackGlass
 
             Else
 
+                ' Neighbours two or three away wrap round the ends of the list.
                 strNextA = x + 2 + 100
                 strPrevA = x + 100
-                strNextB = x + 3 + 100
-                strPrevB = x - 1 + 100
+                strNextB = (x + 2) Mod (intCount + 1) + 101
+                strPrevB = (x - 2 + intCount + 1) Mod (intCount + 1) + 101
 
-                strNextLabelA1 = strLabel1(x + 2)
-                strPrevLabelA1 = strLabel1(x)
-                strNextLabelB1 = strLabel1(x + 3)
-                strPrevLabelB1 = strLabel1(x - 1)
-                strNextLabelC1 = strLabel1(x + 4)
-                strPrevLabelC1 = strLabel1(x - 2)
+                strNextLabelA1 = strItemLabel(x + 1)
+                strPrevLabelA1 = strItemLabel(x - 1)
+                strNextLabelB1 = strItemLabel((x + 2) Mod (intCount + 1))
+                strPrevLabelB1 = strItemLabel((x - 2 + intCount + 1) Mod (intCount + 1))
+                strNextLabelC1 = strItemLabel((x + 3) Mod (intCount + 1))
+                strPrevLabelC1 = strItemLabel((x - 3 + intCount + 1) Mod (intCount + 1))
 
                 MsgBox(strNextLabelA1)
                 MsgBox(strPrevLabelA1)
@@ -523,13 +524,19 @@ Module mdlBlackGlass
         strSort = strSort.Replace("#PREVA", iListCount - 1 + 100)
         strSort = strSort.Replace("#NEXTB", "102")
         strSort = strSort.Replace("#PREVB", iListCount - 2 + 100)
-        strSort = strSort.Replace("#LBLNEXTA", strItemLabel(1))
-        strSort = strSort.Replace("#LBLPREVA", strItemLabel(iListCount - 1))
-        strSort = strSort.Replace("#LBLNEXTB", strItemLabel(2))
-        strSort = strSort.Replace("#LBLPREVB", strItemLabel(iListCount - 2))
-        strSort = strSort.Replace("#LBLNEXTC", strItemLabel(3))
-        strSort = strSort.Replace("#LBLPREVC", strItemLabel(iListCount - 3))
+        strSort = strSort.Replace("#LBLNEXTA", strItemLabel(0))
+        strSort = strSort.Replace("#LBLPREVA", strItemLabel(iListCount - 2))
+        strSort = strSort.Replace("#LBLNEXTB", strItemLabel(1))
+        strSort = strSort.Replace("#LBLPREVB", strItemLabel(iListCount - 3))
+        strSort = strSort.Replace("#LBLNEXTC", strItemLabel(2))
+        strSort = strSort.Replace("#LBLPREVC", strItemLabel(iListCount - 4))
         strSort = strSort.Replace("#ID", strItemLabel.Length + 100)
+
+        If strItemLink.LastOrDefault = "2600" Then
+
+            strWeatherItem = strItemLabel.Length + 100
+
+        End If
 
         strSort += xmlEndFile
         strSort = strSort.Replace("#DIFFUSE", strDiffuse)
@@ -1036,7 +1043,7 @@ Module mdlBlackGlass
 
     ''' <summary>
     ''' False overwrites instead of appending, and WriteLine adds a trailing line break. Any
-    ''' exception is caught and dropped, so a failed write gives no message.
+    ''' exception is caught and shown, and the callers go on.
     ''' </summary>
     Public Sub WriteFile(strFile As String, ByVal strString As String)
 
@@ -1046,6 +1053,7 @@ Module mdlBlackGlass
             objOutFile.Close()
 
         Catch ex As Exception
+            MsgBox(ex.Message)
         End Try
 
     End Sub

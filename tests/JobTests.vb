@@ -137,6 +137,14 @@ Public Class JobTests
                                       frm.btnSave.PerformClick()
                                       AnswerDialog("No")
                                       frm.btnWrite.PerformClick()
+
+                                      ' Cancelling the skin folder dialog ends WRITE with no copy and no message.
+                                      AnswerDialog("Yes")
+                                      AnswerDialog("Cancel")
+                                      Dim tmrOK = AnswerDialog("OK")
+                                      frm.btnWrite.PerformClick()
+                                      Assert.True(tmrOK.Enabled)
+                                      tmrOK.Stop()
                                   End Using
 
                                   Dim xMenu = XDocument.Parse(SkinFile("basichome.menuitems.xml"))

@@ -1,6 +1,6 @@
 ''' <summary>
-''' The rules the jobs rest on: the loaders, the weather modes, the background builder and the
-''' fallback for unknown saved codes.
+''' The rules the jobs rest on: the loaders, the weather modes, the background builder, the older
+''' menu builder and the fallback for unknown saved codes.
 ''' </summary>
 Public Class RuleTests
 
@@ -64,6 +64,25 @@ Public Class RuleTests
         xBG = XDocument.Parse(SkinFile("basichome.bg.xml"))...<control>
         Assert.Equal("backdrops\sky", xBG.Single.<imagepath>.Value)
         Assert.Equal("Control.IsVisible(1000)|Control.IsVisible(100)|Control.IsVisible(101)|Control.IsVisible(102)", xBG.Single.<visible>.Value)
+    End Sub
+
+    <Fact>
+    Public Sub CreateMenu_NeighbourLabelsMatchTheirIDsAndLastWeatherItemKeepsItsID()
+        ' CreateMenu shows its neighbour labels in message boxes; the timer answers every one.
+        Dim tmrOK = AnswerDialog("OK")
+        AddHandler tmrOK.Tick, Sub() tmrOK.Start()
+        mdlBlackGlass.LoadXML("DEF")
+        SetItems({"TV", "Music", "Pictures", "Videos", "Settings", "Weather"}, {"1", "501", "2", "6", "4", "2600"}, {"a", "b", "c", "d", "e", "f"})
+        mdlBlackGlass.strWeatherItem = Nothing
+        mdlBlackGlass.CreateMenu()
+        tmrOK.Stop()
+
+        Assert.Equal("106", mdlBlackGlass.strWeatherItem)
+        Dim xButtons = XDocument.Parse(SkinFile("basichome.menuitems.xml"))...<control>.Where(Function(x) x.<id>.Any)
+        Dim strLabelOf = xButtons.ToDictionary(Function(x) "Control.SetFocus(" & x.<id>.Value & ")", Function(x) x.<label>.Value)
+        For Each xNeighbour In xButtons.SelectMany(Function(x) x.Parent.<control>(1).<control>).Where(Function(x) strLabelOf.ContainsKey(x.<onclick>.Value))
+            Assert.Equal(strLabelOf(xNeighbour.<onclick>.Value), xNeighbour.<label>.Value)
+        Next
     End Sub
 
     <Fact>

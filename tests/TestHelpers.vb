@@ -13,25 +13,27 @@ Module TestHelpers
     End Function
 
     ''' <summary>
-    ''' Answers the next dialog the code opens: types strText into its text box, if given, and
-    ''' clicks the button whose text is strButton.
+    ''' Answers the next dialog the code opens with a button whose text is strButton: types strText
+    ''' into its text box, if given, and clicks the button. The timer stops once it has answered.
     ''' </summary>
-    Public Sub AnswerDialog(ByVal strButton As String, Optional ByVal strText As String = Nothing)
+    Public Function AnswerDialog(ByVal strButton As String, Optional ByVal strText As String = Nothing) As Timer
         Dim tmrAnswer As New Timer With {.Interval = 100}
         AddHandler tmrAnswer.Tick, Sub()
                                         For Each frmOpen As Form In Application.OpenForms
-                                            If Not TypeOf frmOpen Is frmSubMain Then
+                                            Dim btnAnswer = FindControls(frmOpen).OfType(Of Button).FirstOrDefault(Function(btn) btn.Text.Replace("&", "") = strButton)
+                                            If Not TypeOf frmOpen Is frmSubMain AndAlso btnAnswer IsNot Nothing Then
                                                 tmrAnswer.Stop()
                                                 If strText IsNot Nothing Then
                                                     FindControls(frmOpen).OfType(Of TextBox).First.Text = strText
                                                 End If
-                                                FindControls(frmOpen).OfType(Of Button).First(Function(btn) btn.Text.Replace("&", "") = strButton).PerformClick()
+                                                btnAnswer.PerformClick()
                                                 Exit For
                                             End If
                                         Next
                                     End Sub
         tmrAnswer.Start()
-    End Sub
+        Return tmrAnswer
+    End Function
 
     Private Function FindControls(ByVal ctlParent As Control) As IEnumerable(Of Control)
         Return ctlParent.Controls.Cast(Of Control).SelectMany(Function(ctl) FindControls(ctl).Concat({ctl}))
