@@ -279,12 +279,12 @@ Public Class frmSubMain
 
     Private Sub txtPlugin_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtPlugin.KeyPress
 
-        Dim str As String
-        str = "0123456789" & vbBack
+        Dim strAllowed As String
+        strAllowed = "0123456789" & vbBack
 
         ' Only the ten digit characters and backspace pass; every other key press, other control
         ' keys included, is discarded.
-        If str.IndexOf(e.KeyChar) = -1 Then
+        If strAllowed.IndexOf(e.KeyChar) = -1 Then
 
             e.Handled = True
 
@@ -309,7 +309,7 @@ Public Class frmSubMain
         Dim strTemplatePath As String
         Dim strSkinPath As String
         Dim strSkinDir As String
-        Dim bolRUNME As Boolean
+        Dim bolCopyToSkin As Boolean
 
         ' Everything written below comes from the module values set by the last SAVE; nothing is
         ' read from the form controls here.
@@ -327,8 +327,8 @@ Public Class frmSubMain
             If MessageBox.Show("Do you want to run post processing?" & vbCrLf & vbCrLf & "NOTE: This only need to be done once each time you update files in the RUNME folder, if you are not sure what this mean just click yes", "Post Processing", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly) = Windows.Forms.DialogResult.Yes Then
                 ' Waiting for the batch file to finish ensures the template copy below includes
                 ' whatever it changed.
-                Dim pc1 As System.Diagnostics.Process = System.Diagnostics.Process.Start(strRUNMEPath & "runme.bat")
-                pc1.WaitForExit()
+                Dim objRunme As System.Diagnostics.Process = System.Diagnostics.Process.Start(strRUNMEPath & "runme.bat")
+                objRunme.WaitForExit()
             End If
         End If
 
@@ -336,10 +336,10 @@ Public Class frmSubMain
         strSkinPath = mdlBlackGlass.GetPath & "XML\SKIN\"
         mdlBlackGlass.CopyFiles(strTemplatePath, strSkinPath)
 
-        bolRUNME = MessageBox.Show("Your new basichome has been created in \XML\SKIN, do you want to copy them to the skin folder?" & vbCrLf & vbCrLf & _
+        bolCopyToSkin = MessageBox.Show("Your new basichome has been created in \XML\SKIN, do you want to copy them to the skin folder?" & vbCrLf & vbCrLf & _
                                "NOTE: This will overright all files in the direcroty, make sure you have a backup!", "Finshed Creating Basichome", MessageBoxButtons.YesNo, _
                                MessageBoxIcon.Question, MessageBoxDefaultButton.Button1, MessageBoxOptions.DefaultDesktopOnly) = Windows.Forms.DialogResult.Yes
-        If bolRUNME Then
+        If bolCopyToSkin Then
             fbdSkinDir.SelectedPath = "c:\ProgramData\Team MediaPortal\MediaPortal\skin"
             ' A cancelled dialog copies nothing.
             If fbdSkinDir.ShowDialog() <> Windows.Forms.DialogResult.OK Then Exit Sub
@@ -394,14 +394,14 @@ Public Class frmSubMain
     End Sub
 
     Private Sub btnDetail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDetail.Click
-        Dim strDetailPath As String
+        Dim strDetails As String
         Dim strPreview As String
 
-        strDetailPath = mdlBlackGlass.LoadTextFile(mdlBlackGlass.GetPath & "\XML\TEMPLATES\" & mdlBlackGlass.strPreset & "\details.txt")
+        strDetails = mdlBlackGlass.LoadTextFile(mdlBlackGlass.GetPath & "\XML\TEMPLATES\" & mdlBlackGlass.strPreset & "\details.txt")
         strPreview = (mdlBlackGlass.GetPath & "\XML\TEMPLATES\" & mdlBlackGlass.strPreset & "\preview.png").Replace("\", IO.Path.DirectorySeparatorChar)
 
         If btnDetail.Text = "Details" Then
-            lbldetails.Text = strDetailPath
+            lbldetails.Text = strDetails
             ' Image.FromFile throws if the preset has no preview.png. The image shown before is
             ' disposed, which frees its file.
             Dim imgOld As Image = pboxPreview.Image
