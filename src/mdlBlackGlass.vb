@@ -816,7 +816,7 @@ Module mdlBlackGlass
             Dim strIFString As String = "Control.IsVisible("
             Dim strIFLast As String = ""
             Dim strUriID As String = ""
-            Dim counter As Integer
+            Dim intDupIndex As Integer
             Dim strXMLTemp As String
 
             If strItemBG(x).StartsWith("#") Or strItemBG(x).EndsWith(".png") Then
@@ -837,9 +837,9 @@ Module mdlBlackGlass
 
             End If
 
-            counter = Array.IndexOf(strDup, strTempID)
+            intDupIndex = Array.IndexOf(strDup, strTempID)
 
-            If counter = -1 Then
+            If intDupIndex = -1 Then
 
                 ReDim Preserve strDup(x)
                 Dim strBGName As String = ""
@@ -855,11 +855,11 @@ Module mdlBlackGlass
                         ' IDs here are index + 101, matching CreateMenu. CreateNewBG and
                         ' CreateMenuNew use index + 100, so a menu builder and a background
                         ' builder from different pairs give conditions that point at other items.
-                        Dim myValue As Integer = strBGIndex
-                        myValue += 101
-                        strLink = myValue & strIFAppend
+                        Dim intItemID As Integer = strBGIndex
+                        intItemID += 101
+                        strLink = intItemID & strIFAppend
                         strIFLast = strIFLast & strIFString & strLink
-                        strUriID = myValue
+                        strUriID = intItemID
 
                     End If
 
@@ -910,7 +910,7 @@ Module mdlBlackGlass
             Dim strIFString As String = "Control.IsVisible("
             Dim strIFLast As String = ""
             Dim strUriID As String = ""
-            Dim counter As Integer
+            Dim intDupIndex As Integer
             Dim strXMLTemp As String
 
             ' Names starting with "#" or ending in ".png" use the fanart template; anything else
@@ -936,9 +936,9 @@ Module mdlBlackGlass
 
             End If
 
-            counter = Array.IndexOf(strDup, strTempID)
+            intDupIndex = Array.IndexOf(strDup, strTempID)
 
-            If counter = -1 Then
+            If intDupIndex = -1 Then
 
                 ' strDup keeps one slot per item position. A slot stays Nothing when that item's
                 ' background was already emitted. IndexOf still finds the first occurrence, so
@@ -946,7 +946,7 @@ Module mdlBlackGlass
                 ReDim Preserve strDup(intCount)
                 Dim strBGName As String = ""
                 Dim strBGIndex As Integer = -1
-                Dim myValue As Integer
+                Dim intItemID As Integer
 
 
                 'make sure same name wont be duplicated
@@ -959,11 +959,11 @@ Module mdlBlackGlass
                     strBGIndex += 1
                     If strName = strTempID Then
 
-                        myValue = strBGIndex
-                        myValue += 100
-                        strLink = myValue & strIFAppend
+                        intItemID = strBGIndex
+                        intItemID += 100
+                        strLink = intItemID & strIFAppend
                         strIFLast = strIFLast & strIFString & strLink
-                        strUriID = myValue
+                        strUriID = intItemID
 
                     End If
 
@@ -1007,9 +1007,9 @@ Module mdlBlackGlass
             strTemp = "ITEM=" & strItemLabel(i) & ";" & strItemLink(i) & ";" & strItemBG(i) & vbCrLf
             strItems += strTemp
         Next
-        Dim strRSS, strDiffuseMenu, strPresetMenu, strRSSMenu, strTopBarMenu, strWeather As String
+        Dim strOptions, strDiffuseMenu, strPresetMenu, strRSSMenu, strTopBarMenu, strWeather As String
 
-        strRSS = vbCrLf
+        strOptions = vbCrLf
         strRSSMenu = ":Valid settings TRUE or FALSE" & vbCrLf & "RSS=REPLACE" & vbCrLf
         strWeather = ":Valid settings FALSE, ALWAYS or MENU" & vbCrLf & "WEATHER=REPLACE" & vbCrLf
         strWeather = strWeather.Replace("REPLACE", strWeatherType)
@@ -1028,8 +1028,8 @@ Module mdlBlackGlass
         strDiffuseMenu = "DIFFUSE=" & strDiffuse & vbCrLf
         strPresetMenu = "PRESET=" & strPreset & vbCrLf
         strTopBarMenu = "TOPBAR=" & strTopBar & vbCrLf
-        strRSS += strRSSMenu & strWeather & strDiffuseMenu & strPresetMenu & strTopBarMenu
-        strItems += strRSS
+        strOptions += strRSSMenu & strWeather & strDiffuseMenu & strPresetMenu & strTopBarMenu
+        strItems += strOptions
 
         WriteFile(GetPath() & "menuitems.ini", strItems)
 
@@ -1060,7 +1060,7 @@ Module mdlBlackGlass
 
     Public Sub CopyFiles(ByVal strSrcDir As String, ByVal strDestDir As String)
 
-        Dim strDestFile As String
+        Dim strDestSubDir As String
 
         'COPY DIRECTORIES
         For Each strSrcSubDir In My.Computer.FileSystem.GetDirectories _
@@ -1073,9 +1073,9 @@ Module mdlBlackGlass
                 ' Cutting off the source length leaves a part starting with "\" when strSrcDir has
                 ' no trailing backslash: C:\S\img under C:\S gives \img.
                 Dim strRelativeSubdir As String = strSrcSubDir.Substring(iSrcLen)
-                strDestFile = strDestDir & strRelativeSubdir & "\"
+                strDestSubDir = strDestDir & strRelativeSubdir & "\"
 
-                System.IO.Directory.CreateDirectory(strDestFile) '<-- This will create the same folder you have copied to destination folder. If already exists, then VB will automagically ignore it
+                System.IO.Directory.CreateDirectory(strDestSubDir) '<-- This will create the same folder you have copied to destination folder. If already exists, then VB will automagically ignore it
 
                 ' Files in subdirectories are copied whatever their extension and overwrite
                 ' existing ones.
@@ -1083,7 +1083,7 @@ Module mdlBlackGlass
 
                     Dim strBuffer() As String = strSrcFile.Split(IO.Path.DirectorySeparatorChar)
                     Dim iBuffer As Integer = strBuffer.Length - 1
-                    System.IO.File.Copy(strSrcFile, strDestFile & strBuffer(iBuffer), True)
+                    System.IO.File.Copy(strSrcFile, strDestSubDir & strBuffer(iBuffer), True)
                 Next
             End If
 
