@@ -393,8 +393,6 @@ Module mdlBlackGlass
         Dim strDefItems As String = strXMLDefItems
         Dim strDefItemLabel As String = strItemLabel(0)
         Dim strDefItemLink As String = strItemLink(0)
-        Dim strDefItemNextLabel As String = strItemLabel(1)
-        Dim strDefItemPrevLabel As String = strItemLabel.LastOrDefault
         Dim strDefItemID As String = strItemLabel.Count - 1 + 100
         Dim intDefPrev As Integer = strItemLabel.Count - 1
 
@@ -530,11 +528,11 @@ Module mdlBlackGlass
         strSort = strSort.Replace("#LBLPREVB", strItemLabel(iListCount - 3))
         strSort = strSort.Replace("#LBLNEXTC", strItemLabel(2))
         strSort = strSort.Replace("#LBLPREVC", strItemLabel(iListCount - 4))
-        strSort = strSort.Replace("#ID", strItemLabel.Length + 100)
+        strSort = strSort.Replace("#ID", iListCount + 100)
 
         If strItemLink.LastOrDefault = "2600" Then
 
-            strWeatherItem = strItemLabel.Length + 100
+            strWeatherItem = iListCount + 100
 
         End If
 
@@ -734,14 +732,12 @@ Module mdlBlackGlass
     Public Sub CreateWeather()
 
         Dim strWeather As String = strXMLWeather
-        Dim strID As String
 
         ' ALWAYS uses the fixed ID 198 and ignores the menu. MENU uses the weather item's ID found
         ' by the menu builder.
         If strWeatherType = "ALWAYS" Then
 
-            strID = "198"
-            strWeather = strWeather.Replace("#ID", strID)
+            strWeather = strWeather.Replace("#ID", "198")
 
         Else
 
@@ -842,7 +838,6 @@ Module mdlBlackGlass
             If intDupIndex = -1 Then
 
                 ReDim Preserve strDup(x)
-                Dim strBGName As String = ""
                 Dim strBGIndex As Integer = -1
 
 
@@ -944,7 +939,6 @@ Module mdlBlackGlass
                 ' background was already emitted. IndexOf still finds the first occurrence, so
                 ' each background name yields one block.
                 ReDim Preserve strDup(intCount)
-                Dim strBGName As String = ""
                 Dim strBGIndex As Integer = -1
                 Dim intItemID As Integer
 
