@@ -562,7 +562,6 @@ Module mdlBlackGlass
             Dim strLabel1 As String = Item
             Dim strLink As String = strItemLink(strItemNumber)
             Dim strNextA, strNextB, strNextC, strPrevA, strPrevB, strPrevC As String
-            Dim x As Integer = intCount
 
             ' CreateWeather and the background builders read strWeatherItem, so the menu has to be
             ' built before them. Only a link of "2600" sets it; otherwise it keeps its earlier
@@ -576,22 +575,22 @@ Module mdlBlackGlass
             ' IDs here are index + 100, and the neighbours wrap round the ends. With eight items
             ' (intCount 7), item 0 gets NEXTA 101, PREVA 107, PREVB 106 and PREVC 105. Item 7 gets
             ' NEXTA 100, NEXTB 101, NEXTC 102 and PREVA 106. The edge branches read up to index 5
-            ' and down to x - 5, so fewer than six items throws IndexOutOfRangeException.
+            ' and down to intCount - 5, so fewer than six items throws IndexOutOfRangeException.
             If strItemNumber = intCount Then
 
                 strNextA = 100
                 strPrevA = intCount - 1 + 100
                 strNextB = 101
                 strNextC = 102
-                strPrevB = x - 2 + 100
-                strPrevC = x - 3 + 100
+                strPrevB = intCount - 2 + 100
+                strPrevC = intCount - 3 + 100
 
                 strNextLabelA1 = strItemLabel(0)
                 strNextLabelB1 = strItemLabel(1)
                 strNextLabelC1 = strItemLabel(2)
-                strPrevLabelA1 = strItemLabel(x - 1)
-                strPrevLabelB1 = strItemLabel(x - 2)
-                strPrevLabelC1 = strItemLabel(x - 3)
+                strPrevLabelA1 = strItemLabel(intCount - 1)
+                strPrevLabelB1 = strItemLabel(intCount - 2)
+                strPrevLabelC1 = strItemLabel(intCount - 3)
 
             ElseIf strItemNumber = 0 Then
 
@@ -599,15 +598,15 @@ Module mdlBlackGlass
                 strPrevA = intCount + 100
                 strNextB = 102
                 strNextC = 103
-                strPrevB = x - 1 + 100
-                strPrevC = x - 2 + 100
+                strPrevB = intCount - 1 + 100
+                strPrevC = intCount - 2 + 100
 
                 strNextLabelA1 = strItemLabel(1)
                 strNextLabelB1 = strItemLabel(2)
                 strNextLabelC1 = strItemLabel(3)
-                strPrevLabelA1 = strItemLabel(x)
-                strPrevLabelB1 = strItemLabel(x - 1)
-                strPrevLabelC1 = strItemLabel(x - 2)
+                strPrevLabelA1 = strItemLabel(intCount)
+                strPrevLabelB1 = strItemLabel(intCount - 1)
+                strPrevLabelC1 = strItemLabel(intCount - 2)
 
             ElseIf strItemNumber = 1 Then
 
@@ -615,15 +614,15 @@ Module mdlBlackGlass
                 strPrevA = 100
                 strNextB = 103
                 strNextC = 104
-                strPrevB = x + 100
-                strPrevC = x - 1 + 100
+                strPrevB = intCount + 100
+                strPrevC = intCount - 1 + 100
 
                 strNextLabelA1 = strItemLabel(2)
                 strNextLabelB1 = strItemLabel(3)
                 strNextLabelC1 = strItemLabel(4)
                 strPrevLabelA1 = strItemLabel(0)
-                strPrevLabelB1 = strItemLabel(x)
-                strPrevLabelC1 = strItemLabel(x - 1)
+                strPrevLabelB1 = strItemLabel(intCount)
+                strPrevLabelC1 = strItemLabel(intCount - 1)
 
 
             ElseIf strItemNumber = 2 Then
@@ -633,14 +632,14 @@ Module mdlBlackGlass
                 strNextB = 104
                 strNextC = 105
                 strPrevB = 100
-                strPrevC = x + 100
+                strPrevC = intCount + 100
 
                 strNextLabelA1 = strItemLabel(3)
                 strNextLabelB1 = strItemLabel(4)
                 strNextLabelC1 = strItemLabel(5)
                 strPrevLabelA1 = strItemLabel(1)
                 strPrevLabelB1 = strItemLabel(0)
-                strPrevLabelC1 = strItemLabel(x)
+                strPrevLabelC1 = strItemLabel(intCount)
 
 
             ElseIf strItemNumber = intCount - 1 Then
@@ -649,31 +648,31 @@ Module mdlBlackGlass
                 strPrevA = intCount - 2 + 100
                 strNextB = 100
                 strNextC = 101
-                strPrevB = x - 3 + 100
-                strPrevC = x - 4 + 100
+                strPrevB = intCount - 3 + 100
+                strPrevC = intCount - 4 + 100
 
-                strNextLabelA1 = strItemLabel(x)
+                strNextLabelA1 = strItemLabel(intCount)
                 strNextLabelB1 = strItemLabel(0)
                 strNextLabelC1 = strItemLabel(1)
-                strPrevLabelA1 = strItemLabel(x - 2)
-                strPrevLabelB1 = strItemLabel(x - 3)
-                strPrevLabelC1 = strItemLabel(x - 4)
+                strPrevLabelA1 = strItemLabel(intCount - 2)
+                strPrevLabelB1 = strItemLabel(intCount - 3)
+                strPrevLabelC1 = strItemLabel(intCount - 4)
 
             ElseIf strItemNumber = intCount - 2 Then
 
                 strNextA = intCount - 1 + 100
                 strPrevA = intCount - 3 + 100
-                strNextB = x + 100
+                strNextB = intCount + 100
                 strNextC = 100
-                strPrevB = x - 4 + 100
-                strPrevC = x - 5 + 100
+                strPrevB = intCount - 4 + 100
+                strPrevC = intCount - 5 + 100
 
-                strNextLabelA1 = strItemLabel(x - 1)
-                strNextLabelB1 = strItemLabel(x)
+                strNextLabelA1 = strItemLabel(intCount - 1)
+                strNextLabelB1 = strItemLabel(intCount)
                 strNextLabelC1 = strItemLabel(0)
-                strPrevLabelA1 = strItemLabel(x - 3)
-                strPrevLabelB1 = strItemLabel(x - 4)
-                strPrevLabelC1 = strItemLabel(x - 5)
+                strPrevLabelA1 = strItemLabel(intCount - 3)
+                strPrevLabelB1 = strItemLabel(intCount - 4)
+                strPrevLabelC1 = strItemLabel(intCount - 5)
 
 
                 'Default menu
